@@ -367,6 +367,7 @@ Public Class NL2000_scenery_package
 		Next
 		If buildZipFile = True Then
 			Dim cab As New ZipOutputStream(nl2)
+			cab.NameTransform = Nothing
 			ZipConstants.DefaultCodePage = 850
 
 			currentnr = 1
@@ -381,6 +382,7 @@ Public Class NL2000_scenery_package
 						nl2.Close()
 						nl2 = New FileStream(filename.Replace(".nl2", "_" & currentnr.ToString("D3")), FileMode.Create)
 						cab = New ZipOutputStream(nl2)
+						cab.NameTransform = Nothing
 						ZipConstants.DefaultCodePage = 850
 					End If
 					Dim nestedfilename As String = Path.GetFileName(nl2file.FileName)
