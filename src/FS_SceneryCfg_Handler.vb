@@ -279,7 +279,7 @@ Public Class FS_SceneryCfg_Handler
                 Dim doWrite As Boolean = True
                 If p.IsUpdatePackage Then doWrite = False
                 If p.CheckSimulators Then
-                    doWrite = p(myFlightSimulatorType).SimulatorSupported
+                    doWrite = doWrite AndAlso p(myFlightSimulatorType).SimulatorSupported
                 End If
                 ' A package has exactly one priority, so it is written at most once.
                 If doWrite AndAlso myKnownPackages.getPriority(p.DestDir + ".nl2") = priority Then
