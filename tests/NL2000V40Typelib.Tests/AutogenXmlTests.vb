@@ -26,11 +26,12 @@ Public Class AutogenXmlTests
         Return handler
     End Function
 
-    Private Function SavedGuids(handler As FS_AutogenXml_Handler, code As String) As List(Of String)
+    ' Saves once and gives each region's class GUIDs by region code.
+    Private Function SavedGuids(handler As FS_AutogenXml_Handler) As Dictionary(Of String, List(Of String))
         Dim saved As String = Path.Combine(myFolder, "saved.xml")
         handler.SaveXml(saved)
-        Dim region = XDocument.Load(saved).Root.Elements("REGION").Single(Function(r) r.Element("CODE").Value = code)
-        Return region.Elements("CLASS").Select(Function(c) c.Element("GUID").Value).ToList()
+        Return XDocument.Load(saved).Root.Elements("REGION").ToDictionary(Function(r) r.Element("CODE").Value,
+            Function(r) r.Elements("CLASS").Select(Function(c) c.Element("GUID").Value).ToList())
     End Function
 
     <Fact>
@@ -40,14 +41,13 @@ Public Class AutogenXmlTests
         handler.AddLightObjectMdlV405()
         Assert.True(handler.HasLightObjectMdlV405())
 
-        Dim a = SavedGuids(handler, "A")
-        Assert.Equal(6, a.Count)
-        Assert.Equal(1, a.Where(Function(g) g = Light20Guid).Count())
-        Dim l = SavedGuids(handler, "L")
-        Assert.Equal(5, l.Count)
-        Assert.Equal(Light20Guid, l(0))
-        Assert.DoesNotContain(Light20Guid, l.Skip(1))
-        Assert.Equal({"0000X"}, SavedGuids(handler, "X"))
+        Dim saved = SavedGuids(handler)
+        Assert.Equal(6, saved("A").Count)
+        Assert.Equal(1, saved("A").Where(Function(g) g = Light20Guid).Count())
+        Assert.Equal(5, saved("L").Count)
+        Assert.Equal(Light20Guid, saved("L")(0))
+        Assert.DoesNotContain(Light20Guid, saved("L").Skip(1))
+        Assert.Equal({"0000X"}, saved("X"))
     End Sub
 
     <Fact>
@@ -56,7 +56,7 @@ Public Class AutogenXmlTests
         Assert.False(handler.ChangeLightObjectMdl1V405("A"))
         Assert.True(handler.ChangeLightObjectMdl1V405("L"))
         Assert.False(handler.ChangeLightObjectMdl1V405("L"))
-        Assert.Equal({Light20Guid}, SavedGuids(handler, "L"))
+        Assert.Equal({Light20Guid}, SavedGuids(handler)("L"))
     End Sub
 
     <Fact>
@@ -65,9 +65,10 @@ Public Class AutogenXmlTests
         Assert.False(handler.HasLightObjectMdlV412())
         handler.AddLightObjectMdlV412()
         Assert.True(handler.HasLightObjectMdlV412())
-        Assert.Equal(21, SavedGuids(handler, "A").Distinct().Count())
-        Assert.Equal(21, SavedGuids(handler, "L").Count)
-        Assert.Single(SavedGuids(handler, "X"))
+        Dim saved = SavedGuids(handler)
+        Assert.Equal(21, saved("A").Distinct().Count())
+        Assert.Equal(21, saved("L").Count)
+        Assert.Single(saved("X"))
     End Sub
 
     <Fact>
@@ -81,7 +82,7 @@ Public Class AutogenXmlTests
         Dim reloaded As New FS_AutogenXml_Handler
         reloaded.LoadXml(first)
         Assert.True(reloaded.HasLightObjectMdlV405())
-        Assert.Equal(SavedGuids(handler, "A"), SavedGuids(reloaded, "A"))
+        Assert.Equal(SavedGuids(handler)("A"), SavedGuids(reloaded)("A"))
         Dim second As String = Path.Combine(myFolder, "second.xml")
         reloaded.SaveXml(second)
         Assert.Equal(File.ReadAllBytes(first), File.ReadAllBytes(second))

@@ -33,10 +33,11 @@ Public Class PackageTests
         File.WriteAllBytes(fullName, bytes)
     End Sub
 
-    Private Function BuildPackage(fileName As String, Optional isUpdate As Boolean = False, Optional maxPackageSize As Long = 100000000) As String
+    Private Function BuildPackage(fileName As String, Optional maxPackageSize As Long = 100000000, Optional configure As Action(Of NL2000_scenery_package) = Nothing) As String
         Dim package As New NL2000_scenery_package With {.Name = "Test package", .Title = "Test package title",
             .Comment = "a comment", .Source = mySource, .DestDir = "nl2k_v5_EHAM", .Prerequired = "NL2000 v5.01 libraries",
-            .MinInstallerVersion = "V4.0.96", .Bmp = New System.Drawing.Bitmap(8, 4), .IsUpdatePackage = isUpdate}
+            .MinInstallerVersion = "V4.0.96", .Bmp = New System.Drawing.Bitmap(8, 4)}
+        If configure IsNot Nothing Then configure(package)
         Dim packageFile As String = Path.Combine(myRoot, fileName)
         package.savePackage(packageFile, True, maxPackageSize)
         Return packageFile
@@ -69,15 +70,15 @@ Public Class PackageTests
 
     <Fact>
     Public Sub SavedPackageReadsBackWithHeaderSimulatorsAndFiles()
-        Dim builder As New NL2000_scenery_package With {.Name = "Test package", .Title = "Title", .Comment = "c",
-            .Source = mySource, .DestDir = "nl2k_v5_EHAM", .Prerequired = "", .MinInstallerVersion = "V4.0.96",
-            .Bmp = New System.Drawing.Bitmap(8, 4), .IsUpdatePackage = True, .CheckSimulators = True}
-        builder(FLIGHT_SIMULATORS.FSX).SimulatorSupported = False
-        builder.savePackage(Path.Combine(myRoot, "pkg.nl2"), True, 100000000)
-
-        Dim package = ReadPackage(Path.Combine(myRoot, "pkg.nl2"))
+        Dim package = ReadPackage(BuildPackage("pkg.nl2", configure:=
+            Sub(builder)
+                builder.IsUpdatePackage = True
+                builder.CheckSimulators = True
+                builder(FLIGHT_SIMULATORS.FSX).SimulatorSupported = False
+            End Sub))
         Assert.False(package.FailedToRead)
-        Assert.Equal({"Test package", "Title", "c", "nl2k_v5_EHAM", "V4.0.96"}, {package.Name, package.Title, package.Comment, package.DestDir, package.MinInstallerVersion})
+        Assert.Equal({"Test package", "Test package title", "a comment", "nl2k_v5_EHAM", "NL2000 v5.01 libraries", "V4.0.96"},
+                     {package.Name, package.Title, package.Comment, package.DestDir, package.Prerequired, package.MinInstallerVersion})
         Assert.True(package.IsUpdatePackage)
         Assert.True(package.CheckSimulators)
         Assert.False(package(FLIGHT_SIMULATORS.FSX).SimulatorSupported)
@@ -139,11 +140,7 @@ Public Class PackageTests
 
     <Fact>
     Public Sub ObsoleteNameWithoutCorrectdataLeavesPrepar3dV4Unsupported()
-        Dim builder As New NL2000_scenery_package With {.Name = "NL2000 v4.0 3D", .Title = "t", .Comment = "",
-            .Source = mySource, .DestDir = "nl2k_v4_3D", .Prerequired = "", .MinInstallerVersion = "V4.0.96",
-            .Bmp = New System.Drawing.Bitmap(2, 2)}
-        builder.savePackage(Path.Combine(myRoot, "old.nl2"), True, 100000000)
-        Dim package = ReadPackage(Path.Combine(myRoot, "old.nl2"))
+        Dim package = ReadPackage(BuildPackage("old.nl2", configure:=Sub(builder) builder.Name = "NL2000 v4.0 3D"))
         Assert.False(package(FLIGHT_SIMULATORS.PREPAR3DV4).SimulatorSupported)
         Assert.True(package(FLIGHT_SIMULATORS.PREPAR3DV5).SimulatorSupported)
     End Sub
@@ -174,7 +171,7 @@ Public Class PackageTests
     End Sub
 
     Private Function InstallAndRecord(isUpdate As Boolean) As String
-        Dim packageFile = BuildPackage("pkg.nl2", isUpdate)
+        Dim packageFile = BuildPackage("pkg.nl2", configure:=Sub(builder) builder.IsUpdatePackage = isUpdate)
         Dim package As New NL2000_scenery_package
         package.installPackage(packageFile, myInstall, mySimulators, False)
         Dim record As String = Path.Combine(myRoot, "record.nl2")
