@@ -424,13 +424,13 @@ Public Class NL2000_scenery_package
 		Dim file As String = ""
 		Dim nestedfile As String = ""
 		For Each nl2folder As NL2000_folder In mySourceDirectories
-			Dim currentdir As String = myInstallPath & "\" & myDestDir & nl2folder.Path
+			Dim currentdir As String = TargetInFolder(myInstallPath, myDestDir & nl2folder.Path)
 			For Each nl2file As NL2000_file In nl2folder.Files
 				nestedfile = nl2folder.Path & "\" & nl2file.FileName
 				If nestedfile.ToLower.Contains("@fs") Then
 					For Each fsApp As NL2000_flight_simulator In fscoll
 						If fsApp.ExePath <> "" Then
-							file = fsApp.ExePath & nestedfile.Replace("@fs", "").Substring(1)
+							file = TargetInFolder(fsApp.ExePath, nestedfile.Replace("@fs", "").Substring(1))
 							If (Not ReservedFile(file)) Then
 								If System.IO.File.Exists(file) Then System.IO.File.Delete(file)
 							End If
@@ -439,12 +439,12 @@ Public Class NL2000_scenery_package
 				ElseIf nl2folder.Path.ToLower.Contains("@mydocs") Then
 					For Each fsApp As NL2000_flight_simulator In fscoll
 						If fsApp.SavedFlightPath <> "" Then
-							file = fsApp.SavedFlightPath & nestedfile.Replace("@mydocs", "").Substring(1)
+							file = TargetInFolder(fsApp.SavedFlightPath, nestedfile.Replace("@mydocs", "").Substring(1))
 							If System.IO.File.Exists(file) Then System.IO.File.Delete(file)
 						End If
 					Next
 				Else
-					file = currentdir + "\" + nl2file.FileName
+					file = TargetInFolder(myInstallPath, myDestDir & nestedfile)
 					If System.IO.File.Exists(file) Then
 						System.IO.File.Delete(file)
 						If (Path.GetExtension(file).ToLower = ".exe") Then NL2000_shortcut.RemoveShortcut(file)

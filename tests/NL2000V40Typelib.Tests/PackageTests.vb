@@ -170,13 +170,14 @@ Public Class PackageTests
         End Try
     End Sub
 
-    Private Function InstallAndRecord(isUpdate As Boolean) As String
+    Private Function InstallAndRecord(isUpdate As Boolean, Optional storedFolderPath As String = Nothing) As String
         Dim packageFile = BuildPackage("pkg.nl2", configure:=Sub(builder) builder.IsUpdatePackage = isUpdate)
         Dim package As New NL2000_scenery_package
         package.installPackage(packageFile, myInstall, mySimulators, False)
         Dim record As String = Path.Combine(myRoot, "record.nl2")
         package.InstallPath = myInstall
         package.FileName = record
+        If storedFolderPath IsNot Nothing Then package.SourceDirectories(1).Path = storedFolderPath
         package.savePackage(record, False, 100000000)
         ReadPackage(record).uninstallPackage(mySimulators)
         Return record
@@ -193,6 +194,15 @@ Public Class PackageTests
             Assert.True(File.Exists(Path.Combine(simulator.ExePath, "effects", "fx_1.bmp")))
             Assert.False(File.Exists(Path.Combine(simulator.SavedFlightPath, "flights", "demo.flt")))
         Next
+    End Sub
+
+    <Fact>
+    Public Sub UninstallRefusesAStoredFolderOutsideTheInstallFolder()
+        Dim outside As String = Path.Combine(myRoot, "outside")
+        Directory.CreateDirectory(outside)
+        File.WriteAllText(Path.Combine(outside, "keep.txt"), "keep")
+        Assert.Throws(Of InvalidDataException)(Function() InstallAndRecord(False, "\..\..\outside"))
+        Assert.True(File.Exists(Path.Combine(outside, "keep.txt")))
     End Sub
 
     <Fact>
