@@ -10,12 +10,12 @@ Public Class FS_AutogenXml_Handler
     Private myAutogenDefaultXml As New AUTOGEN
 
     ''' <summary>
-    ''' True when a region with CODE "A" or "B" holds a class with the GUID that
+    ''' True when a region with CODE "A" or "L" holds a class with the GUID that
     ''' AddLightObjectMdlV405 gives its autogen_light_4 class. GUIDs are compared as exact strings.
     ''' </summary>
     Public Function HasLightObjectMdlV405() As Boolean
         For Each region As AUTOGENREGION In myAutogenDefaultXml.Items
-            If region.CODE = "A" Or region.CODE = "B" Then
+            If region.CODE = "A" Or region.CODE = "L" Then
                 For Each buildingclass As AUTOGENREGIONCLASS In region.CLASS
                     If buildingclass.GUID = "63dab3d5218c41758264d7201f272023" Then
                         Return True
@@ -27,12 +27,12 @@ Public Class FS_AutogenXml_Handler
     End Function
 
     ''' <summary>
-    ''' True when a region with CODE "A" or "B" holds a class with the GUID of the first class
+    ''' True when a region with CODE "A" or "L" holds a class with the GUID of the first class
     ''' (gr_4) that AddLightObjectMdlV412 appends.
     ''' </summary>
     Public Function HasLightObjectMdlV412() As Boolean
         For Each region As AUTOGENREGION In myAutogenDefaultXml.Items
-            If region.CODE = "A" Or region.CODE = "B" Then
+            If region.CODE = "A" Or region.CODE = "L" Then
                 For Each buildingclass As AUTOGENREGIONCLASS In region.CLASS
                     If buildingclass.GUID = "f0ce5ae9440fb8bc57884da83889e376" Then
                         Return True
@@ -98,7 +98,7 @@ Public Class FS_AutogenXml_Handler
                 ReDim Preserve region.CLASS(region.CLASS.Length)
                 region.CLASS(region.CLASS.Length - 1) = createClass("2a04e84f45a0fef03af95382e7a8e6ca", "nl2000_autogen_w_10  ", "582be4d54384d36d561fb8b68bcff9f2")
                 ReDim Preserve region.CLASS(region.CLASS.Length)
-                region.CLASS(region.CLASS.Length - 1) = createClass("71ebcab44dda01bf1488aebc217aac3e", "nl2000_autogen _w_20 ", "b39234d6491115c164b9f89f3a8d231c")
+                region.CLASS(region.CLASS.Length - 1) = createClass("71ebcab44dda01bf1488aebc217aac3e", "nl2000_autogen_w_20 ", "b39234d6491115c164b9f89f3a8d231c")
 
 
             End If
@@ -234,8 +234,11 @@ Public Class FS_AutogenXml_Handler
         Dim tmpStreamReader As New IO.StreamReader(tmpFile)
         Dim deserializer As New System.Xml.Serialization.XmlSerializer(myAutogenDefaultXml.GetType())
         ' The root element must be AUTOGEN with no namespace, or Deserialize throws.
-        myAutogenDefaultXml = DirectCast(deserializer.Deserialize(tmpStreamReader), AUTOGEN)
-        tmpStreamReader.Close()
+        Try
+            myAutogenDefaultXml = DirectCast(deserializer.Deserialize(tmpStreamReader), AUTOGEN)
+        Finally
+            tmpStreamReader.Close()
+        End Try
     End Sub
 
 End Class
