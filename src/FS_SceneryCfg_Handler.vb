@@ -36,28 +36,31 @@ Public Class FS_SceneryCfg_Handler
         myAreas = New Collection
 
         oSR = New System.IO.StreamReader(FileName, myEncoding)
-        While Not oSR.EndOfStream
-            sLine = oSR.ReadLine
-            ' A length above 9 needs at least "[Area." plus four characters, as in "[Area.001]"
-            ' (10 characters).
-            If sLine.Length > 9 AndAlso sLine.Substring(0, 6).ToLower = "[area." Then
-                sArea = New FS_SceneryArea
-                myAreas.Add(sArea)
-                ' Example: "[Area.012]" becomes "012]", then "012", then 12.
-                sArea.Area = Integer.Parse(sLine.Substring(6).Replace("]", "").Trim)
-            End If
-            If Not IsNothing(sArea) Then
-                If sLine.Length > 6 AndAlso sLine.Substring(0, 6).ToLower = "title=" Then sArea.Title = sLine.Substring(6)
-                If sLine.Length > 11 AndAlso sLine.Substring(0, 11).ToLower = "texture_id=" Then sArea.Texture_ID = sLine.Substring(11)
-                If sLine.Length > 6 AndAlso sLine.Substring(0, 6).ToLower = "local=" Then sArea.Local = sLine.Substring(6)
-                If sLine.Length > 6 AndAlso sLine.Substring(0, 6).ToLower = "layer=" Then sArea.Layer = sLine.Substring(6)
-                ' A length above 10 admits "Active=TRUE" (11 characters). CBool accepts True/False
-                ' text in any case and throws on anything else.
-                If sLine.Length > 10 AndAlso sLine.Substring(0, 7).ToLower = "active=" Then sArea.Active = CBool(sLine.Substring(7).Trim)
-                If sLine.Length > 12 AndAlso sLine.Substring(0, 9).ToLower = "required=" Then sArea.Required = CBool(sLine.Substring(9).Trim)
-            End If
-        End While
-        oSR.Close()
+        Try
+            While Not oSR.EndOfStream
+                sLine = oSR.ReadLine
+                ' A length above 9 needs at least "[Area." plus four characters, as in "[Area.001]"
+                ' (10 characters).
+                If sLine.Length > 9 AndAlso sLine.Substring(0, 6).ToLower = "[area." Then
+                    sArea = New FS_SceneryArea
+                    myAreas.Add(sArea)
+                    ' Example: "[Area.012]" becomes "012]", then "012", then 12.
+                    sArea.Area = Integer.Parse(sLine.Substring(6).Replace("]", "").Trim)
+                End If
+                If Not IsNothing(sArea) Then
+                    If sLine.Length > 6 AndAlso sLine.Substring(0, 6).ToLower = "title=" Then sArea.Title = sLine.Substring(6)
+                    If sLine.Length > 11 AndAlso sLine.Substring(0, 11).ToLower = "texture_id=" Then sArea.Texture_ID = sLine.Substring(11)
+                    If sLine.Length > 6 AndAlso sLine.Substring(0, 6).ToLower = "local=" Then sArea.Local = sLine.Substring(6)
+                    If sLine.Length > 6 AndAlso sLine.Substring(0, 6).ToLower = "layer=" Then sArea.Layer = sLine.Substring(6)
+                    ' A length above 10 admits "Active=TRUE" (11 characters). CBool accepts True/False
+                    ' text in any case and throws on anything else.
+                    If sLine.Length > 10 AndAlso sLine.Substring(0, 7).ToLower = "active=" Then sArea.Active = CBool(sLine.Substring(7).Trim)
+                    If sLine.Length > 12 AndAlso sLine.Substring(0, 9).ToLower = "required=" Then sArea.Required = CBool(sLine.Substring(9).Trim)
+                End If
+            End While
+        Finally
+            oSR.Close()
+        End Try
 
     End Sub
 
@@ -86,23 +89,26 @@ Public Class FS_SceneryCfg_Handler
         Dim sa As FS_SceneryArea = Nothing
         Dim newFileName As String = myFileName + ".nl2"
         Dim oSR As StreamReader = New StreamReader(myFileName, myEncoding)
-        While Not oSR.EndOfStream
-            sl = oSR.ReadLine
-            If sl.Length > 9 AndAlso sl.Substring(0, 6).ToLower = "[area." Then
-                sa = New FS_SceneryArea
-                areas.Add(sa)
-                sa.Area = Integer.Parse(sl.Substring(6).Replace("]", "").Trim)
-            End If
-            If Not IsNothing(sa) Then
-                If sl.Length > 6 AndAlso sl.Substring(0, 6).ToLower = "title=" Then sa.Title = sl.Substring(6)
-                ' CInt throws if a Layer value is not numeric.
-                If sl.Length > 6 AndAlso sl.Substring(0, 6).ToLower = "layer=" Then sa.Layer = CInt(sl.Substring(6))
-                If sl.Length > 6 AndAlso sl.Substring(0, 6).ToLower = "local=" Then sa.Local = sl.Substring(6)
-            End If
+        Try
+            While Not oSR.EndOfStream
+                sl = oSR.ReadLine
+                If sl.Length > 9 AndAlso sl.Substring(0, 6).ToLower = "[area." Then
+                    sa = New FS_SceneryArea
+                    areas.Add(sa)
+                    sa.Area = Integer.Parse(sl.Substring(6).Replace("]", "").Trim)
+                End If
+                If Not IsNothing(sa) Then
+                    If sl.Length > 6 AndAlso sl.Substring(0, 6).ToLower = "title=" Then sa.Title = sl.Substring(6)
+                    ' CInt throws if a Layer value is not numeric.
+                    If sl.Length > 6 AndAlso sl.Substring(0, 6).ToLower = "layer=" Then sa.Layer = CInt(sl.Substring(6))
+                    If sl.Length > 6 AndAlso sl.Substring(0, 6).ToLower = "local=" Then sa.Local = sl.Substring(6)
+                End If
 
-            allLines.Add(sl)
-        End While
-        oSR.Close()
+                allLines.Add(sl)
+            End While
+        Finally
+            oSR.Close()
+        End Try
 
         ' find the highest area number
         Dim MaxNumber As Integer = -1
