@@ -527,6 +527,7 @@ Public Class NL2000_scenery_package
 				End If
 			Else
 				myFailedToRead = True
+				nl2.Close()
 				Exit Sub
 			End If
 
@@ -565,7 +566,7 @@ Public Class NL2000_scenery_package
 			nl2.Read(int1, 0, 4)
 			stringlength = bytes2int(int1)
 			nl2.Read(buf, 0, stringlength)
-			Dim memstream As New MemoryStream(buf)
+			Dim memstream As New MemoryStream(CType(buf.Clone(), Byte()))
 			myBmp = New Bitmap(memstream)
 
 			nl2.Read(int1, 0, 4)
@@ -798,6 +799,7 @@ Public Class NL2000_scenery_package
 			End If
 			nl2.Read(buf, 0, 24)
 		Else
+			nl2.Close()
 			Exit Sub
 		End If
 
@@ -832,7 +834,7 @@ Public Class NL2000_scenery_package
 		nl2.Read(int1, 0, 4)
 		stringlength = bytes2int(int1)
 		nl2.Read(buf, 0, stringlength)
-		Dim memstream As New MemoryStream(buf)
+		Dim memstream As New MemoryStream(CType(buf.Clone(), Byte()))
 		myBmp = New Bitmap(memstream)
 
 		nl2.Read(int1, 0, 4)
