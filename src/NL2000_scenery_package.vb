@@ -713,14 +713,14 @@ Public Class NL2000_scenery_package
 		Dim targetName As String = targetFullPath
 		Try
 			Dim targetFile As New FileStream(targetName, FileMode.Create)
-			Dim filebuffer((1024 * 1024)) As Byte
+			Dim filebuffer(bufsize) As Byte
 			Dim bytesResting As Long = Zipentry.Size
 			While bytesResting > bufsize
 				If (myShuttingDown = True) Then Exit Sub
-				zipfile.Read(filebuffer, 0, 1024 * 1024)
-				targetFile.Write(filebuffer, 0, 1024 * 1024)
+				zipfile.Read(filebuffer, 0, bufsize)
+				targetFile.Write(filebuffer, 0, bufsize)
 				bytesResting -= bufsize
-				myProcessedFileSize += 1024 * 1024 / NumberOfFsApps
+				myProcessedFileSize += bufsize / NumberOfFsApps
 				i = myProcessedFileSize * 100 / myTotalFileSize
 				RaiseEvent ProgressIndication(i)
 			End While
@@ -734,14 +734,14 @@ Public Class NL2000_scenery_package
 			Try
 				System.IO.Directory.CreateDirectory(myTempDir)
 				Dim targetFile As New FileStream(myTempDir & "\" & System.IO.Path.GetFileName(targetFullPath), FileMode.Create)
-				Dim filebuffer((1024 * 1024)) As Byte
+				Dim filebuffer(bufsize) As Byte
 				Dim bytesResting As Long = Zipentry.Size
 				While bytesResting > bufsize
 					If (myShuttingDown = True) Then Exit Sub
-					zipfile.Read(filebuffer, 0, 1024 * 1024)
-					targetFile.Write(filebuffer, 0, 1024 * 1024)
+					zipfile.Read(filebuffer, 0, bufsize)
+					targetFile.Write(filebuffer, 0, bufsize)
 					bytesResting -= bufsize
-					myProcessedFileSize += 1024 * 1024 / NumberOfFsApps
+					myProcessedFileSize += bufsize / NumberOfFsApps
 					i = myProcessedFileSize * 100 / myTotalFileSize
 					RaiseEvent ProgressIndication(i)
 				End While
@@ -760,14 +760,14 @@ Public Class NL2000_scenery_package
 
 	Private Sub SkipInstallFile(zipfile As ZipInputStream, Zipentry As ZipEntry, NumberOfFsApps As Integer)
 		Dim i As Integer
-		Dim filebuffer((1024 * 1024)) As Byte
+		Dim filebuffer(bufsize) As Byte
 		Dim bytesResting As Long = Zipentry.Size
 		Try
 			While bytesResting > bufsize
 				If (myShuttingDown = True) Then Exit Sub
-				zipfile.Read(filebuffer, 0, 1024 * 1024)
+				zipfile.Read(filebuffer, 0, bufsize)
 				bytesResting -= bufsize
-				myProcessedFileSize += 1024 * 1024 / NumberOfFsApps
+				myProcessedFileSize += bufsize / NumberOfFsApps
 				i = myProcessedFileSize * 100 / myTotalFileSize
 				RaiseEvent ProgressIndication(i)
 			End While
