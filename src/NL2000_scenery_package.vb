@@ -17,7 +17,6 @@ Public Class NL2000_scenery_package
 	Private Const myIdentifier2 As String = "NL2000 install package 2"
 	Private Const myIdentifier3 As String = "NL2000 install package 3"
 	Private myMinInstallerVersion As String
-	Private myDummy As String
 	Private myIsUpdatePackage As Boolean
 	Private myName As String
 	Private myTitle As String
@@ -235,7 +234,6 @@ Public Class NL2000_scenery_package
 			i += 1
 		Loop While i <= 1000
 		Dim nl2 As New FileStream(filename, FileMode.Create, FileAccess.Write)
-		Dim buf(65536) As Byte
 		Dim currentpackagesize As Long = 0
 		Dim currentnr As Long = 1
 		If myMinInstallerVersion.Trim <> "" Then
@@ -244,7 +242,6 @@ Public Class NL2000_scenery_package
 			Dim str As String = myMinInstallerVersion & "                                                                     "
 			bytes = System.Text.Encoding.UTF8.GetBytes(str.Substring(0, 10))
 			nl2.Write(bytes, 0, bytes.Length)
-			ReDim bytes(0)
 			If myIsUpdatePackage Then
 				nl2.WriteByte(1)
 			Else
@@ -257,7 +254,7 @@ Public Class NL2000_scenery_package
 			index += 2
 			For Each keyvalue As KeyValuePair(Of NL2000_enums.FLIGHT_SIMULATORS, NL2000_scenery_package_simulatordata) In mySimulatorData
 				Dim psimdata As NL2000_scenery_package_simulatordata = keyvalue.Value
-				bytes(index) = CInt(psimdata.Simulator)
+				bytes(index) = psimdata.Simulator
 				bytes(index + 1) = psimdata.SimulatorSupported
 				index += 2
 			Next
