@@ -183,7 +183,7 @@ Public Class FS_SceneryCfg_Handler
         Dim SkipLine As Boolean = False
         Dim nextSceneryInsert As Integer = firstSceneryInsert
         Dim nextLayerInsert As Integer = firstLayerInsert
-        For Each l As Object In allLines
+        For Each l As String In allLines
 
             ' check to see if we are in the area
             If l.Length > 6 AndAlso l.Substring(0, 6).ToLower = "[area." Then
@@ -231,7 +231,7 @@ Public Class FS_SceneryCfg_Handler
                         If tmp >= firstLayerInsert Then
                             tmp += packages.Count
                         End If
-                        l = "Layer=" + Convert.ToInt32(tmp).ToString("D3")
+                        l = "Layer=" + tmp.ToString("D3")
                     End If
                 End If
 
@@ -298,7 +298,7 @@ Public Class FS_SceneryCfg_Handler
                     sw.WriteLine("Local=" + nl2000Path + "\" + p.DestDir)
                     sw.WriteLine("Layer=" + nextLayerInsert.ToString("D3"))
                     sw.WriteLine("Active=" + CStr(p(myFlightSimulatorType).IsActive))
-                    sw.WriteLine("Required=" + "FALSE")
+                    sw.WriteLine("Required=FALSE")
                     sw.WriteLine(" ")
                     nextSceneryInsert += 1
                     nextLayerInsert += 1
