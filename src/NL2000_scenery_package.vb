@@ -988,12 +988,12 @@ Public Class NL2000_scenery_package
 	Private Sub correctpackagedata(filename As String)
 		Dim isEducation As Boolean = False
 		Dim isPrepar3dV4 As Boolean = False
-		Dim FixMe As String = Path.GetFileName(filename).ToLower
+		Dim normalizedFileName As String = Path.GetFileName(filename).ToLower
 		For i As Integer = 2 To 99
 			Dim currentversion As String = i.ToString("00")
-			FixMe = FixMe.Replace("nl2k_v5." & currentversion, "nl2k_v5.xx")
+			normalizedFileName = normalizedFileName.Replace("nl2k_v5." & currentversion, "nl2k_v5.xx")
 		Next
-		Select Case FixMe
+		Select Case normalizedFileName
 			Case "nl2k_v4_3d.nl2"
 			Case "nl2k_v4_education.nl2"
 				myIdenticalPackage = "NL2000 v5.0 education"

@@ -9,10 +9,10 @@ Public Class NL2000_shortcut
     ''' </summary>
     Public Shared Sub CreateShortcut(executable As String)
         Try
-            Dim scriptsFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
+            Dim desktopFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
             ' Example: "C:\x\NL2000.exe" gives "NL2000.lnk".
             Dim shortcutFilename As String = System.IO.Path.GetFileName(executable).Replace(System.IO.Path.GetExtension(executable), ".lnk")
-            Dim shortcutPath As String = System.IO.Path.Combine(scriptsFolder, shortcutFilename)
+            Dim shortcutPath As String = System.IO.Path.Combine(desktopFolder, shortcutFilename)
 
             Dim wsh = New WshShell
             Dim shortcut = CType(wsh.CreateShortcut(shortcutPath), IWshShortcut)
@@ -33,9 +33,9 @@ Public Class NL2000_shortcut
     Public Shared Sub RemoveShortcut(executable As String)
 
         Try
-            Dim scriptsFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
+            Dim desktopFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
             Dim shortcutFilename As String = System.IO.Path.GetFileName(executable).Replace(System.IO.Path.GetExtension(executable), ".lnk")
-            Dim shortcutPath As String = System.IO.Path.Combine(scriptsFolder, shortcutFilename)
+            Dim shortcutPath As String = System.IO.Path.Combine(desktopFolder, shortcutFilename)
 
             If System.IO.File.Exists(shortcutPath) Then
                 System.IO.File.Delete(shortcutPath)
